@@ -9,7 +9,7 @@ Module CRHstSalLib
     Public H_DADOS As TD_DadosHistorico
     Public oDll As CRLib80.CRBiblioteca
     Public oSql As CRSql80.CRSql
-    Public oErro As CRErro80.CRGerenciadorDeErros
+    Public oErro As New CRErro80.CRGerenciadorDeErros
 
     Public gCnx As ADODB.Connection
     ' *************** Fim de Declaração de Variáveis Globais **********************
