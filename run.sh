@@ -1,15 +1,17 @@
 #!/usr/bin/env bash
 # ./run.sh test            builds everything and runs the tests
 # ./run.sh example ARGS    builds and starts the example (see README.md)
-# Installs Mono, MariaDB and Xvfb where missing (as root), starts MariaDB and, without a display,
+# Installs Mono, MariaDB, Xvfb and the pt_BR.UTF-8 locale where missing (as root), starts MariaDB and, without a display,
 # Xvfb, and loads the schema into the database the command uses.
 set -euo pipefail
 cd "$(dirname "$0")"
 what=${1:?usage: ./run.sh test | ./run.sh example CODPESSOA CARGO SALARIO}; shift
 
-if ! command -v mono >/dev/null || ! command -v mariadbd >/dev/null || ! command -v Xvfb >/dev/null; then
+if ! command -v mono >/dev/null || ! command -v mariadbd >/dev/null || ! command -v Xvfb >/dev/null ||
+   ! locale -a 2>/dev/null | grep -qx pt_BR.utf8; then
     apt-get update -qq
-    DEBIAN_FRONTEND=noninteractive apt-get install -y -qq mono-complete mariadb-server xvfb >/dev/null
+    DEBIAN_FRONTEND=noninteractive apt-get install -y -qq mono-complete mariadb-server xvfb locales >/dev/null
+    sed -i 's/^# *pt_BR.UTF-8/pt_BR.UTF-8/' /etc/locale.gen && locale-gen >/dev/null
 fi
 mysqladmin ping --silent 2>/dev/null || service mariadb start >/dev/null
 if [ -z "${DISPLAY:-}" ]; then

@@ -33,4 +33,71 @@ Module TestesDialogo
         Confere("12", vHist.CR_aCodMotivo, "CR_aCodMotivo")
         Confere("15/03/2026", vHist.CR_aDataAlteracao, "CR_aDataAlteracao")
     End Sub
+
+    Public Sub ContinuaCriticaMotivoEData()
+        Dim vHist As CRHistoricoSalarial = Dialogo(0, False, "10/03/2026")
+        Dim vData As VB6MaskEdBox = Nothing
+        Quando("fDadosHistorico", Sub(f)
+                                      vData = Controle(Of VB6MaskEdBox)(f, "txDataAlt")
+                                      Clica(f, "cmdContinua")
+                                  End Sub)
+        Quando("msg", AddressOf OK)
+        Quando("fDadosHistorico", Sub(f)
+                                      Controle(Of VB6ComboBox)(f, "cbMotivo").SelectedIndex = 1
+                                      vData.Text = "1203"
+                                      Clica(f, "cmdContinua")
+                                  End Sub)
+        Quando("msg", AddressOf OK)
+        Quando("fDadosHistorico", Sub(f)
+                                      vData.Text = "31022026"
+                                      Clica(f, "cmdContinua")
+                                  End Sub)
+        Quando("msg", AddressOf OK)
+        Quando("fDadosHistorico", Sub(f)
+                                      vData.Text = "09032026"
+                                      Clica(f, "cmdContinua")
+                                  End Sub)
+        Quando("msg", AddressOf OK)
+        Quando("fDadosHistorico", Sub(f)
+                                      vData.Text = "10032026"
+                                      Clica(f, "cmdContinua")
+                                  End Sub)
+        Confere(0, vHist.CR_PedeDadosHistorico(), "retorno")
+        Confere("Selecione um motivo.|Data inválida.|Data inválida.|A data não pode ser anterior à data limite.", String.Join("|", Mensagens), "mensagens 184, 22, 22 e 474")
+        Confere("3", vHist.CR_aCodMotivo, "CR_aCodMotivo")
+        Confere("10/03/2026", vHist.CR_aDataAlteracao, "CR_aDataAlteracao no dia limite")
+    End Sub
+
+    Public Sub CancelaEFechaAbremDialogoNovo()
+        Dim vHist As CRHistoricoSalarial = Dialogo(0, False, Nothing)
+        vHist.CR_aCodMotivo = "99"
+        vHist.CR_aDataAlteracao = "05/05/2025"
+        Dim vNovo As String = ""
+        Quando("fDadosHistorico", Sub(f)
+                                      Controle(Of VB6ComboBox)(f, "cbMotivo").SelectedIndex = 1
+                                      Controle(Of VB6MaskEdBox)(f, "txDataAlt").Text = "15032026"
+                                      Clica(f, "cmdCancela")
+                                  End Sub)
+        Confere(1, vHist.CR_PedeDadosHistorico(), "retorno de Cancela")
+        Quando("fDadosHistorico", Sub(f)
+                                      vNovo = Controle(Of VB6ComboBox)(f, "cbMotivo").ListCount & " " & Controle(Of VB6ComboBox)(f, "cbMotivo").ListIndex & " " & Controle(Of VB6MaskEdBox)(f, "txDataAlt").FormattedText
+                                      f.Close()
+                                  End Sub)
+        Confere(1, vHist.CR_PedeDadosHistorico(), "retorno ao fechar a janela")
+        Confere("3 0 " & Format(Today, "01/MM/yyyy"), vNovo, "segundo diálogo")
+        Confere("99", vHist.CR_aCodMotivo, "CR_aCodMotivo")
+        Confere("05/05/2025", vHist.CR_aDataAlteracao, "CR_aDataAlteracao")
+    End Sub
+
+    Public Sub DispensaComDataDoChamador()
+        Dim vHist As CRHistoricoSalarial = Dialogo(1, True, Nothing)
+        vHist.CR_aDataAlteracao = "20/05/2026"
+        Dim vData As VB6MaskEdBox = Nothing
+        Quando("fDadosHistorico", Sub(f)
+                                      vData = Controle(Of VB6MaskEdBox)(f, "txDataAlt")
+                                      Clica(f, "cmdDispensa")
+                                  End Sub)
+        Confere(2, vHist.CR_PedeDadosHistorico(), "retorno")
+        Confere("False 20/05/2026", vData.Enabled & " " & vData.FormattedText, "data desabilitada")
+    End Sub
 End Module
