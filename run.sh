@@ -13,7 +13,7 @@ if ! command -v mono >/dev/null || ! command -v mariadbd >/dev/null || ! command
     DEBIAN_FRONTEND=noninteractive apt-get install -y -qq mono-complete mariadb-server xvfb locales >/dev/null
     sed -i 's/^# *pt_BR.UTF-8/pt_BR.UTF-8/' /etc/locale.gen && locale-gen >/dev/null
 fi
-mysqladmin ping --silent 2>/dev/null || service mariadb start >/dev/null
+mysqladmin ping --silent >/dev/null 2>&1 || service mariadb start >/dev/null
 if [ -z "${DISPLAY:-}" ]; then
     export DISPLAY=:99
     pgrep -x Xvfb >/dev/null || { Xvfb :99 -screen 0 1024x768x24 >/dev/null 2>&1 & sleep 2; }

@@ -98,6 +98,7 @@ Module TestesDialogo
                                       Clica(f, "cmdDispensa")
                                   End Sub)
         Confere(2, vHist.CR_PedeDadosHistorico(), "retorno")
+        Cancela(vHist)
         Confere("False 20/05/2026", vData.Enabled & " " & vData.FormattedText, "data desabilitada")
     End Sub
 End Module

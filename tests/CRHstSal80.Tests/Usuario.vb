@@ -20,6 +20,12 @@ Module Usuario
         pCaixa.Controls.OfType(Of Button)().First(Function(b) b.Text = "OK").PerformClick()
     End Sub
 
+    ' Cancels the dialog, so that a skipped one (Retorno 2) does not stay behind for the next tests.
+    Sub Cancela(ByVal pHist As CRHstSal80.CRHistoricoSalarial)
+        Quando("fDadosHistorico", Sub(f) Clica(f, "cmdCancela"))
+        pHist.CR_PedeDadosHistorico()
+    End Sub
+
     Function Controle(Of T As Control)(ByVal pForm As Form, ByVal pNome As String) As T
         Return CType(pForm.Controls.Find(pNome, True)(0), T)
     End Function
