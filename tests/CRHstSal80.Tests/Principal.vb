@@ -2,7 +2,8 @@ Imports System.Configuration
 Imports System.Reflection
 Imports CRHstSal80
 
-' Runs every public method of the Testes... modules and ends with "N passed, N failed".
+' Runs every public method of the test modules and ends with "N passed, N failed". TestesInicializa
+' comes first: its first tests need a process where no component has been initialized yet.
 Module Principal
     Public gConexao As New ADODB.Connection
     Public Mensagens As New List(Of String)
@@ -11,7 +12,7 @@ Module Principal
     Function Main() As Integer
         Dim vPassou As Integer = 0, vFalhou As Integer = 0
         gConexao.Open(ConfigurationManager.AppSettings("Conexao"))
-        For Each vTipo As Type In GetType(Principal).Assembly.GetTypes().Where(Function(t) t.Name.StartsWith("Testes"))
+        For Each vTipo As Type In {GetType(TestesInicializa), GetType(TestesDialogo), GetType(TestesDados)}
             For Each vTeste As MethodInfo In vTipo.GetMethods(BindingFlags.Public Or BindingFlags.Static)
                 Mensagens.Clear()
                 Try

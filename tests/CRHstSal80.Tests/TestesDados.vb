@@ -206,6 +206,17 @@ Module TestesDados
         Confere("2026-03-01 900.00 -", Historico(8201), "histórico")
     End Sub
 
+    Public Sub AtualizaCargoSalarioSemTransacaoNaClasse2()
+        Sql("INSERT INTO PESSOA_FIS_FUNC (pffCodPessoa, pffValorSalario) VALUES (8251, 900)")
+        Dim vHist As CRHistoricoSalarial = Atualiza(8251, "01/03/2026", 1000)
+        vHist.CR_iBDClasse = 2
+        vHist.CR_Inicializa()
+        vHist.CR_aHSDenominacao = New String("x"c, 61)
+        Quando("msg", AddressOf OK)
+        Confere(False, vHist.CR_AtualizaCargoSalario(), "retorno")
+        Confere(1000D, Valor("SELECT pffValorSalario AS v FROM PESSOA_FIS_FUNC WHERE pffCodPessoa = 8251"), "pessoa, sem desfazer")
+    End Sub
+
     Public Sub AtualizaMensagens832()
         Dim vHist As CRHistoricoSalarial = Atualiza(0, "01/03/2026", 1000)
         Quando("msg", AddressOf OK)

@@ -72,19 +72,20 @@ Module TestesDialogo
         Dim vHist As CRHistoricoSalarial = Dialogo(0, False, Nothing)
         vHist.CR_aCodMotivo = "99"
         vHist.CR_aDataAlteracao = "05/05/2025"
-        Dim vNovo As String = ""
+        Dim vNovo As String = "", vPrimeiro As Form = Nothing
         Quando("fDadosHistorico", Sub(f)
+                                      vPrimeiro = f
                                       Controle(Of VB6ComboBox)(f, "cbMotivo").SelectedIndex = 1
                                       Controle(Of VB6MaskEdBox)(f, "txDataAlt").Text = "15032026"
                                       Clica(f, "cmdCancela")
                                   End Sub)
         Confere(1, vHist.CR_PedeDadosHistorico(), "retorno de Cancela")
         Quando("fDadosHistorico", Sub(f)
-                                      vNovo = Controle(Of VB6ComboBox)(f, "cbMotivo").ListCount & " " & Controle(Of VB6ComboBox)(f, "cbMotivo").ListIndex & " " & Controle(Of VB6MaskEdBox)(f, "txDataAlt").FormattedText
+                                      vNovo = (f Is vPrimeiro) & " " & Controle(Of VB6ComboBox)(f, "cbMotivo").ListCount & " " & Controle(Of VB6ComboBox)(f, "cbMotivo").ListIndex & " " & Controle(Of VB6MaskEdBox)(f, "txDataAlt").FormattedText
                                       f.Close()
                                   End Sub)
         Confere(1, vHist.CR_PedeDadosHistorico(), "retorno ao fechar a janela")
-        Confere("3 0 " & Format(Today, "01/MM/yyyy"), vNovo, "segundo diálogo")
+        Confere("False 3 0 " & Format(Today, "01/MM/yyyy"), vNovo, "segundo diálogo")
         Confere("99", vHist.CR_aCodMotivo, "CR_aCodMotivo")
         Confere("05/05/2025", vHist.CR_aDataAlteracao, "CR_aDataAlteracao")
     End Sub
