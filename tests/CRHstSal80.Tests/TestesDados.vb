@@ -86,15 +86,19 @@ Module TestesDados
         Confere("2000.10 -", Valor("SELECT CONCAT(ValorSalario, ' ', IFNULL(DataVigencia, '-')) AS v FROM RGL_HISTORICO_SALARIAL WHERE CodPessoa = 6001"), "registro alterado")
     End Sub
 
+    ' A gratification of the person: its keys and an act.
+    Private Function PessoaComGratificacao(ByVal pPessoa As Integer) As CRHistoricoSalarial
+        PessoaComGratificacao = Pessoa(pPessoa)
+        PessoaComGratificacao.CR_aDataAlteracao = "01/03/2026"
+        PessoaComGratificacao.CR_aCodMotivo = "12"
+        PessoaComGratificacao.CR_aHGCodTabela = "T"
+        PessoaComGratificacao.CR_aHGCodGratificacao = "G"
+        PessoaComGratificacao.CR_aHGAtoDesignacao = "Portaria 7"
+    End Function
+
     Public Sub SalvaGratificacaoIncluiEAltera()
-        Dim vHist As CRHistoricoSalarial = Pessoa(6101)
-        vHist.CR_aDataAlteracao = "15/03/2026"
-        vHist.CR_aCodMotivo = "12"
-        vHist.CR_aCodEmpresaCargo = "E"
-        vHist.CR_aHGCodTabela = "T"
-        vHist.CR_aHGCodGratificacao = "G"
+        Dim vHist As CRHistoricoSalarial = PessoaComGratificacao(6101)
         vHist.CR_aHGValorGratificacao = 300.25
-        vHist.CR_aHGAtoDesignacao = "Portaria 7"
         vHist.CR_aHGDataIncorporacao = "20/03/2026"
         vHist.CR_Salva(cr1Gratificacao, crEnumHSModoSalva.cr1SalvaInclusao)
         Confere(0, vHist.CR_oRetorno, "inclusão")
@@ -236,15 +240,10 @@ Module TestesDados
     End Sub
 
     Public Sub AtualizaGratificacaoIncluiERemove()
-        Dim vHist As CRHistoricoSalarial = Pessoa(9001)
-        vHist.CR_aDataAlteracao = "01/03/2026"
-        vHist.CR_aCodMotivo = "12"
-        vHist.CR_aHGCodTabela = "T"
-        vHist.CR_aHGCodGratificacao = "G"
+        Dim vHist As CRHistoricoSalarial = PessoaComGratificacao(9001)
         vHist.CR_aHGDataVigencia = "01/02/2026"
         vHist.CR_aHGValorGratificacao = 350.5
         vHist.CR_aHGCodRubrica = 77
-        vHist.CR_aHGAtoDesignacao = "Portaria 7"
         vHist.CR_aHGDataIniFuncConf = "05/02/2026"
         Confere(True, vHist.CR_AtualizaGratificacao(crEnumHSModoAlteracao.crIncluirGratificacao), "inclusão")
         Confere("2026-02-01 77 Portaria 7 2026-02-05", Valor("SELECT CONCAT(gpsDataVigencia, ' ', gpsCodRubrica, ' ', gpsAtoDesignacao, ' ', gpsDataIniFuncConf) AS v FROM GRATIF_PESSOA WHERE gpsCodPessoa = 9001"), "GRATIF_PESSOA")

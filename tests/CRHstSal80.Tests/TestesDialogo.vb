@@ -36,32 +36,16 @@ Module TestesDialogo
 
     Public Sub ContinuaCriticaMotivoEData()
         Dim vHist As CRHistoricoSalarial = Dialogo(0, False, "10/03/2026")
-        Dim vData As VB6MaskEdBox = Nothing
-        Quando("fDadosHistorico", Sub(f)
-                                      vData = Controle(Of VB6MaskEdBox)(f, "txDataAlt")
-                                      Clica(f, "cmdContinua")
-                                  End Sub)
-        Quando("msg", AddressOf OK)
-        Quando("fDadosHistorico", Sub(f)
-                                      Controle(Of VB6ComboBox)(f, "cbMotivo").SelectedIndex = 1
-                                      vData.Text = "1203"
-                                      Clica(f, "cmdContinua")
-                                  End Sub)
-        Quando("msg", AddressOf OK)
-        Quando("fDadosHistorico", Sub(f)
-                                      vData.Text = "31022026"
-                                      Clica(f, "cmdContinua")
-                                  End Sub)
-        Quando("msg", AddressOf OK)
-        Quando("fDadosHistorico", Sub(f)
-                                      vData.Text = "09032026"
-                                      Clica(f, "cmdContinua")
-                                  End Sub)
-        Quando("msg", AddressOf OK)
-        Quando("fDadosHistorico", Sub(f)
-                                      vData.Text = "10032026"
-                                      Clica(f, "cmdContinua")
-                                  End Sub)
+        Quando("fDadosHistorico", Sub(f) Clica(f, "cmdContinua"))
+        For Each vDigitada As String In {"1203", "31022026", "09032026", "10032026"}
+            Dim vData As String = vDigitada
+            Quando("msg", AddressOf OK)
+            Quando("fDadosHistorico", Sub(f)
+                                          Controle(Of VB6ComboBox)(f, "cbMotivo").SelectedIndex = 1
+                                          Controle(Of VB6MaskEdBox)(f, "txDataAlt").Text = vData
+                                          Clica(f, "cmdContinua")
+                                      End Sub)
+        Next
         Confere(0, vHist.CR_PedeDadosHistorico(), "retorno")
         Confere("Selecione um motivo.|Data inválida.|Data inválida.|A data não pode ser anterior à data limite.", String.Join("|", Mensagens), "mensagens 184, 22, 22 e 474")
         Confere("3", vHist.CR_aCodMotivo, "CR_aCodMotivo")
