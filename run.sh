@@ -15,8 +15,10 @@ if ! command -v mono >/dev/null || ! command -v mariadbd >/dev/null || ! command
 fi
 mysqladmin ping --silent >/dev/null 2>&1 || service mariadb start >/dev/null
 if [ -z "${DISPLAY:-}" ]; then
+    # Where an Xvfb already serves :99, this one just exits.
     export DISPLAY=:99
-    pgrep -x Xvfb >/dev/null || { Xvfb :99 -screen 0 1024x768x24 >/dev/null 2>&1 & sleep 2; }
+    Xvfb :99 -screen 0 1024x768x24 >/dev/null 2>&1 &
+    sleep 2
 fi
 
 db=crhstsal80; [ "$what" = test ] && db=crhstsal80_testes
