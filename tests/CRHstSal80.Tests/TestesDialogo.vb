@@ -77,13 +77,13 @@ Module TestesDialogo
     Public Sub DispensaComDataDoChamador()
         Dim vHist As CRHistoricoSalarial = Dialogo(1, True, Nothing)
         vHist.CR_aDataAlteracao = "20/05/2026"
-        Dim vData As VB6MaskEdBox = Nothing
+        Dim vData As String = ""
         Quando("fDadosHistorico", Sub(f)
-                                      vData = Controle(Of VB6MaskEdBox)(f, "txDataAlt")
+                                      vData = Controle(Of VB6MaskEdBox)(f, "txDataAlt").Enabled & " " & Controle(Of VB6MaskEdBox)(f, "txDataAlt").FormattedText
                                       Clica(f, "cmdDispensa")
                                   End Sub)
         Confere(2, vHist.CR_PedeDadosHistorico(), "retorno")
         Cancela(vHist)
-        Confere("False 20/05/2026", vData.Enabled & " " & vData.FormattedText, "data desabilitada")
+        Confere("False 20/05/2026", vData, "data desabilitada")
     End Sub
 End Module
