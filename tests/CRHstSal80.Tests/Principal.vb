@@ -35,6 +35,10 @@ Module Principal
         End If
     End Sub
 
+    Sub Sql(ByVal pSQL As String)
+        gConexao.Execute(pSQL)
+    End Sub
+
     ' The column v of the first row, Nothing when there is none.
     Function Valor(ByVal pSQL As String) As Object
         Dim vRs As ADODB.Recordset = gConexao.Execute(pSQL)

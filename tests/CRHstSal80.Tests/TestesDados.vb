@@ -6,10 +6,6 @@ Module TestesDados
     Private Const SALARIAL As String = "INSERT INTO RGL_HISTORICO_SALARIAL (CodPessoa, DataAlteracao, CodMotivo, CodCargo, ValorSalario) VALUES "
     Private Const GRATIFICACAO As String = "INSERT INTO RGL_HISTORICO_GRATIFICACAO (CodPessoa, DataAlteracao, CodMotivo, CodEmpresaGratificacao, CodTabela, CodGratificacao, ValorGratificacao, AtoDesignacao, DataIniFuncConf) VALUES "
 
-    Private Sub Sql(ByVal pSQL As String)
-        gConexao.Execute(pSQL)
-    End Sub
-
     ' What pCampo gives for each record, from the current one to the end of the set.
     Private Function Lista(ByVal pHist As CRHistoricoSalarial, ByVal pQual As crEnumHSSelectSet, ByVal pCampo As Func(Of CRHistoricoSalarial, Object)) As String
         Dim vLista As New List(Of String)
@@ -189,7 +185,7 @@ Module TestesDados
     Public Sub AtualizaCargoSalarioDispensadoNaoGravaHistorico()
         Sql("INSERT INTO PESSOA_FIS_FUNC (pffCodPessoa) VALUES (8101)")
         Dim vHist As CRHistoricoSalarial = Atualiza(8101, "01/03/2026", 1500)
-        Valor("INSERT IGNORE INTO HSTSALAR VALUES (12, 'Promoção') RETURNING 1 AS v")
+        Sql("INSERT IGNORE INTO HSTSALAR VALUES (12, 'Promoção')")
         vHist.CR_iPodeDispensar = True
         Quando("fDadosHistorico", Sub(f) Clica(f, "cmdDispensa"))
         Confere(2, vHist.CR_PedeDadosHistorico(), "diálogo")

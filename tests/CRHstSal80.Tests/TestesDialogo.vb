@@ -4,7 +4,7 @@ Imports VBLibrary
 ' Job 2: the history-data dialog.
 Module TestesDialogo
     Private Function Dialogo(ByVal pModo As Integer, ByVal pPodeDispensar As Boolean, ByVal pDataLimite As Object) As CRHistoricoSalarial
-        Valor("INSERT IGNORE INTO HSTSALAR VALUES (12, 'Promoção'), (3, 'Enquadramento') RETURNING 1 AS v")
+        Sql("INSERT IGNORE INTO HSTSALAR VALUES (12, 'Promoção'), (3, 'Enquadramento')")
         Dim vHist As CRHistoricoSalarial = Componente()
         vHist.CR_iModoDoHistorico = pModo
         vHist.CR_iPodeDispensar = pPodeDispensar
