@@ -565,6 +565,7 @@ VB6Annotation(GlobalClass:=True)> Public Class CRHistoricoSalarial
             Exit Sub
         End If
 
+        If Not mDset Is Nothing Then If mDset.State = 1 Then mDset.Close()
         mDset = Nothing
         mDset = New ADODB.Recordset
 
@@ -669,6 +670,7 @@ TrataErro:
         If mInicializado = False Then
             oErro.CR_ExibeErros(1005, "", vbOKOnly + vbCritical, "Método: PedeDadosHistorico", 1)
             mRetorno = 2
+            CR_PedeDadosHistorico = -1
             Exit Function
         End If
 
@@ -716,6 +718,7 @@ TrataErro:
             Exit Sub
         End If
 
+        If Not mDset Is Nothing Then If mDset.State = 1 Then mDset.Close()
         mDset = Nothing
         mDset = New ADODB.Recordset
 
@@ -1086,6 +1089,7 @@ MontaGratificacao:
 
         'FECHA RECORDSET
 TerminaProc:
+        If vrs.State = 1 Then vrs.Close()
         vrs = Nothing
 
         Exit Sub
@@ -1148,6 +1152,7 @@ TrataErro:
                 gCnx.Execute(oTraducao.CR_SQLGerado)
             Else
                 oErro.CR_ExibeErros(1019, oTraducao.CR_MsgErro & vbCrLf & oTraducao.CR_SQLGerado, vbOKOnly + vbCritical, "Método: AtualizaCargoSalario", 0)
+                If mClasseBD <> 2 Then gCnx.RollbackTrans()
                 Exit Function
             End If
 
@@ -1169,15 +1174,18 @@ TrataErro:
                 vrs = gCnx.Execute(oTraducao.CR_SQLGerado, , 0)
             Else
                 oErro.CR_ExibeErros(1019, oTraducao.CR_MsgErro & vbCrLf & oTraducao.CR_SQLGerado, vbOKOnly + vbCritical, "Método: AtualizaCargoSalario", 0)
+                If mClasseBD <> 2 Then gCnx.RollbackTrans()
                 Exit Function
             End If
 
             oTraducao = Nothing
 
-            'VERIFICA SE ENCONTROU REGISTROS
-            If vrs.EOF <> True Then
+            'VERIFICA SE ENCONTROU REGISTROS COM SALARIO
+            If vrs.EOF <> True AndAlso Not VB6VariantMethods.IsNull6(vrs.Fields("ValorSalario").Value) _
+                AndAlso vrs.Fields("ValorSalario").Value <> 0 Then
                 vTxsalario = ((mValorSalario * 100) / vrs.Fields("ValorSalario").Value) - 100
             End If
+            vrs.Close()
         End If
 
         vSQL = "UPDATE PESSOA_FIS_FUNC "
@@ -1195,6 +1203,7 @@ TrataErro:
             gCnx.Execute(oTraducaoUppdPessFuncFisica.CR_SQLGerado)
         Else
             oErro.CR_ExibeErros(1019, oTraducaoUppdPessFuncFisica.CR_MsgErro & vbCrLf & oTraducaoUppdPessFuncFisica.CR_SQLGerado, vbOKOnly + vbCritical, "Método: AtualizaCargoSalario", 0)
+            If mClasseBD <> 2 Then gCnx.RollbackTrans()
             Exit Function
         End If
 
@@ -1258,6 +1267,7 @@ TrataErro:
                     gCnx.Execute(oTraducaoInPessHistSal.CR_SQLGerado)
                 Else
                     oErro.CR_ExibeErros(1019, oTraducaoInPessHistSal.CR_MsgErro & vbCrLf & oTraducaoInPessHistSal.CR_SQLGerado, vbOKOnly + vbCritical, "Método: AtualizaCargoSalario", 0)
+                    If mClasseBD <> 2 Then gCnx.RollbackTrans()
                     Exit Function
                 End If
 
@@ -1350,6 +1360,7 @@ Trata_Erro:
             gCnx.Execute(oTraducao.CR_SQLGerado)
         Else
             oErro.CR_ExibeErros(1019, oTraducao.CR_MsgErro & vbCrLf & oTraducao.CR_SQLGerado, vbOKOnly + vbCritical, "Método: AtualizaGratificacao", 0)
+            If mClasseBD <> 2 Then gCnx.RollbackTrans()
             Exit Function
         End If
 
@@ -1418,6 +1429,7 @@ Trata_Erro:
             gCnx.Execute(oTraducaoDelPessHistGrat.CR_SQLGerado)
         Else
             oErro.CR_ExibeErros(1019, oTraducaoDelPessHistGrat.CR_MsgErro & vbCrLf & oTraducaoDelPessHistGrat.CR_SQLGerado, vbOKOnly + vbCritical, "Método: AtualizaGratificacao", 0)
+            If mClasseBD <> 2 Then gCnx.RollbackTrans()
             Exit Function
         End If
 
@@ -1506,6 +1518,7 @@ Trata_Erro:
                 gCnx.Execute(oTraducao.CR_SQLGerado)
             Else
                 oErro.CR_ExibeErros(1019, oTraducao.CR_MsgErro & vbCrLf & oTraducao.CR_SQLGerado, vbOKOnly + vbCritical, "Método: AtualizaGratificacao", 0)
+                If mClasseBD <> 2 Then gCnx.RollbackTrans()
                 Exit Function
             End If
 
@@ -1669,6 +1682,7 @@ TrataErro:
             Exit Sub
         End If
 
+        If Not mDset Is Nothing Then If mDset.State = 1 Then mDset.Close()
         mDset = Nothing
         mDset = New ADODB.Recordset
 
@@ -1993,7 +2007,7 @@ TrataErro:
         On Error GoTo TrataErro
 
         vSQL = "SELECT " & pColuna & " FROM " & pTabela
-        gCnx.Execute(vSQL, , 0)
+        gCnx.Execute(vSQL, , 0).Close()
 
         CR_f77ExisteColunaTabela = True
 TrataFim:
@@ -2008,6 +2022,7 @@ TrataErro:
     ' SUB-ROTINAS INTERNAS
     Private Sub Class_Terminate_VB6()
         On Error Resume Next
+        mDset.Close()
     End Sub
 
     Private Sub Class_Initialize_VB6()

@@ -52,6 +52,7 @@ Module CRHstSalLib
         End If
 ' Reached after both success and error.
 Sair:
+        If Not R_RecSet Is Nothing Then R_RecSet.Close()
         R_RecSet = Nothing
         Exit Sub
 Trata_Erros:

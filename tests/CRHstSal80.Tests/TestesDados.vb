@@ -174,11 +174,12 @@ Module TestesDados
 
     Public Sub AtualizaCargoSalarioComVariacao()
         Sql("INSERT INTO PESSOA_FIS_FUNC (pffCodPessoa) VALUES (8001)")
-        Confere(True, Atualiza(8001, "01/01/2026", 1000).CR_AtualizaCargoSalario(), "primeiro salário")
+        Confere(True, Atualiza(8001, "01/12/2025", 0).CR_AtualizaCargoSalario(), "salário zero")
+        Confere(True, Atualiza(8001, "01/01/2026", 1000).CR_AtualizaCargoSalario(), "depois do salário zero")
         Confere(True, Atualiza(8001, "01/03/2026", 1250).CR_AtualizaCargoSalario(), "segundo salário")
-        Confere("2026-01-01 1000.00 100.00,2026-03-01 1250.00 25.00", Historico(8001), "variação contra o mais novo")
+        Confere("2025-12-01 0.00 100.00,2026-01-01 1000.00 100.00,2026-03-01 1250.00 25.00", Historico(8001), "variação contra o mais novo")
         Confere(True, Atualiza(8001, "01/03/2026", 1234.56).CR_AtualizaCargoSalario(), "mesma data e motivo")
-        Confere("2026-01-01 1000.00 100.00,2026-03-01 1234.56 23.46", Historico(8001), "registro substituído")
+        Confere("2025-12-01 0.00 100.00,2026-01-01 1000.00 100.00,2026-03-01 1234.56 23.46", Historico(8001), "registro substituído")
         Confere("C1234,56 2 K GR 1234.56", Valor("SELECT CONCAT(pffCodCargo, ' ', pffNivelSalarial, ' ', pffCodClasse, ' ', pffCodTabSalarial, ' ', pffValorSalario) AS v FROM PESSOA_FIS_FUNC WHERE pffCodPessoa = 8001"), "pessoa")
     End Sub
 
@@ -237,6 +238,8 @@ Module TestesDados
 
     Public Sub AtualizaGratificacaoIncluiERemove()
         Dim vHist As CRHistoricoSalarial = PessoaComGratificacao(9001)
+        Quando("msg", AddressOf OK)
+        Confere(False, vHist.CR_AtualizaGratificacao(crEnumHSModoAlteracao.crIncluirGratificacao), "inclusão sem vigência")
         vHist.CR_aHGDataVigencia = "01/02/2026"
         vHist.CR_aHGValorGratificacao = 350.5
         vHist.CR_aHGCodRubrica = 77

@@ -1,7 +1,8 @@
 Imports System.Reflection
 
 ' Answers the dialog and the message boxes as a user would, from a timer on the UI thread: each
-' step waits until its form (a message box, or the form of that name) is the one in front.
+' step waits until its form (a message box, or the form of that name) is the one in front. Once
+' started, the timer goes on, so that it also closes a box that no step expects.
 Module Usuario
     Private ReadOnly mPassos As New Queue(Of KeyValuePair(Of String, Action(Of Form)))
     Private WithEvents mRelogio As New Timer With {.Interval = 50}
@@ -36,14 +37,16 @@ Module Usuario
 
     Private Sub mRelogio_Tick() Handles mRelogio.Tick
         Dim vFrente As Form = Application.OpenForms.Cast(Of Form)().LastOrDefault(Function(f) f.Visible)
-        If mPassos.Count = 0 Then
-            mRelogio.Stop()
-        ElseIf vFrente IsNot Nothing AndAlso CInt(mMostrando.GetValue(vFrente)) = 0 AndAlso If(vFrente.GetType().Name = "MessageBoxForm", "msg", vFrente.Name) = mPassos.Peek().Key Then
+        If mPassos.Count = 0 AndAlso vFrente Is Nothing Then
+            mEspera = 0
+        ElseIf mPassos.Count > 0 AndAlso vFrente IsNot Nothing AndAlso CInt(mMostrando.GetValue(vFrente)) = 0 AndAlso If(vFrente.GetType().Name = "MessageBoxForm", "msg", vFrente.Name) = mPassos.Peek().Key Then
             ' Run from the message loop, not inside Tick, so that the timer goes on in the boxes it opens.
             mEspera = 0
             vFrente.BeginInvoke(mPassos.Dequeue().Value, vFrente)
         ElseIf mEspera > 200 Then
-            ' Ten seconds without the expected form: close them all rather than hang.
+            ' Ten seconds without the expected form, or with a form that no step expects: close them
+            ' all rather than hang.
+            mEspera = 0
             mPassos.Clear()
             For Each vForm As Form In Application.OpenForms.Cast(Of Form)().Reverse().ToList()
                 If vForm.GetType().Name = "MessageBoxForm" Then OK(vForm) Else vForm.Close()
