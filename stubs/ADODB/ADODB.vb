@@ -46,14 +46,11 @@ Public Class Recordset
     Private ReadOnly mNomes As New List(Of String)
     Private ReadOnly mLinhas As New List(Of Object())
     Private mPosicao As Integer
-    Private mAberto As Boolean
 
     Public Sub New()
     End Sub
 
-    ' Open when the command returned rows (a SELECT), as in ADO.
     Friend Sub New(ByVal pLeitor As MySqlDataReader)
-        mAberto = pLeitor.FieldCount > 0
         For i As Integer = 0 To pLeitor.FieldCount - 1
             mNomes.Add(pLeitor.GetName(i))
         Next
@@ -74,16 +71,16 @@ Public Class Recordset
         mPosicao += 1
     End Sub
 
-    ' 1 when open, 0 when closed.
+    ' 1 when open: as in ADO, a command that returned columns (a SELECT) gives an open recordset.
     Public ReadOnly Property State As Integer
         Get
-            Return If(mAberto, 1, 0)
+            Return If(mNomes.Count > 0, 1, 0)
         End Get
     End Property
 
     Public Sub Close()
+        mNomes.Clear()
         mLinhas.Clear()
-        mAberto = False
     End Sub
 
     ' The column of the current record, by name as the database wrote it; NULL gives DBNull.
