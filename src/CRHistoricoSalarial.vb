@@ -16,7 +16,6 @@ VB6Annotation(GlobalClass:=True)> Public Class CRHistoricoSalarial
     Private mModoHistorico As crEnumHSModoHistorico
     'PROPRIEDADES DO MODULO
     '*****************************************************************
-    'CR_DataFinal {Property Write}
     Private mDataFinal As Object
     Public WriteOnly Property CR_DataFinal() As Object
         Set(ByVal Value As Object)
@@ -26,7 +25,6 @@ VB6Annotation(GlobalClass:=True)> Public Class CRHistoricoSalarial
         End Set
     End Property
 
-    'CR_DataInicial {Property Write}
     Private mDataInicial As Object
     Public WriteOnly Property CR_DataInicial() As Object
         Set(ByVal Value As Object)
@@ -36,7 +34,6 @@ VB6Annotation(GlobalClass:=True)> Public Class CRHistoricoSalarial
         End Set
     End Property
 
-    'CR_iDataLimite {Property Write}
     Public WriteOnly Property CR_iDataLimite() As Object
         Set(ByVal Value As Object)
 
@@ -45,7 +42,6 @@ VB6Annotation(GlobalClass:=True)> Public Class CRHistoricoSalarial
         End Set
     End Property
 
-    'CR_iPodeDispensar {Property Write}
     Public WriteOnly Property CR_iPodeDispensar() As Boolean
         Set(ByVal Value As Boolean)
 
@@ -53,7 +49,6 @@ VB6Annotation(GlobalClass:=True)> Public Class CRHistoricoSalarial
 
         End Set
     End Property
-    'CR_iModoDoHistorico {Property Write}
     Public WriteOnly Property CR_iModoDoHistorico() As crEnumHSModoHistorico
         Set(ByVal Value As crEnumHSModoHistorico)
 
@@ -63,7 +58,6 @@ VB6Annotation(GlobalClass:=True)> Public Class CRHistoricoSalarial
         End Set
     End Property
 
-    'CR_aCodPessoa {Property Let/Get}
     Private mCodPessoa As Integer
     Public Property CR_aCodPessoa() As Integer
         Get
@@ -78,7 +72,6 @@ VB6Annotation(GlobalClass:=True)> Public Class CRHistoricoSalarial
         End Set
     End Property
 
-    'CR_aDataAlteracao {Property Let/Get}
     Private mDataAlteracao As Object
     Public Property CR_aDataAlteracao() As Object
         Get
@@ -93,7 +86,6 @@ VB6Annotation(GlobalClass:=True)> Public Class CRHistoricoSalarial
         End Set
     End Property
 
-    'CR_aCodMotivo {Property Let/Get}
     Private mCodMotivo As String = ""
     Public Property CR_aCodMotivo() As String
         Get
@@ -107,7 +99,6 @@ VB6Annotation(GlobalClass:=True)> Public Class CRHistoricoSalarial
 
         End Set
     End Property
-    'CR_aHGCodTabela {Property Let/Get}
     Private mCodTabelaGrat As String = ""
     Public Property CR_aHGCodTabela() As String
         Get
@@ -122,7 +113,6 @@ VB6Annotation(GlobalClass:=True)> Public Class CRHistoricoSalarial
         End Set
     End Property
 
-    'CR_aHGDataVigencia {Property Let/Get}
     Private mDataVigenciaGrat As Object
     Public Property CR_aHGDataVigencia() As Object
         Get
@@ -137,7 +127,6 @@ VB6Annotation(GlobalClass:=True)> Public Class CRHistoricoSalarial
         End Set
     End Property
 
-    'CR_aHGCodGratificacao {Property Let/Get}
     Private mCodGratificacao As String = ""
     Public Property CR_aHGCodGratificacao() As String
         Get
@@ -152,7 +141,6 @@ VB6Annotation(GlobalClass:=True)> Public Class CRHistoricoSalarial
         End Set
     End Property
 
-    'CR_aHGDenominacao {Property Let/Get}
     Private mDenominacao As String = ""
     Public Property CR_aHGDenominacao() As String
         Get
@@ -167,7 +155,6 @@ VB6Annotation(GlobalClass:=True)> Public Class CRHistoricoSalarial
         End Set
     End Property
 
-    'CR_aHGValorGratificacao {Property Let/Get}
     Private mValorGratificacao As Double
     Public Property CR_aHGValorGratificacao() As Double
         Get
@@ -182,7 +169,6 @@ VB6Annotation(GlobalClass:=True)> Public Class CRHistoricoSalarial
         End Set
     End Property
 
-    'CR_aHGVariacaoPercentual {Property Let/Get}
     Private mVariacaoPercentual As Double
     Public Property CR_aHGVariacaoPercentual() As Double
         Get
@@ -197,7 +183,6 @@ VB6Annotation(GlobalClass:=True)> Public Class CRHistoricoSalarial
         End Set
     End Property
 
-    'CR_aHGCodRubrica {Property Let}
     Private mCodRubrica As Short
     Public WriteOnly Property CR_aHGCodRubrica() As Short
         Set(ByVal Value As Short)
@@ -207,7 +192,6 @@ VB6Annotation(GlobalClass:=True)> Public Class CRHistoricoSalarial
         End Set
     End Property
 
-    'CR_aHGValorIncorporacao {Property Let/Get}
     Private mValorIncorporacao As Double
     Public Property CR_aHGValorIncorporacao() As Double
         Get
@@ -222,7 +206,6 @@ VB6Annotation(GlobalClass:=True)> Public Class CRHistoricoSalarial
         End Set
     End Property
 
-    'CR_aHGAtoDesignacao {Property Let/Get}
     Private mAtoDesignacao As String = ""
     Public Property CR_aHGAtoDesignacao() As String
         Get
@@ -237,7 +220,6 @@ VB6Annotation(GlobalClass:=True)> Public Class CRHistoricoSalarial
         End Set
     End Property
 
-    'CR_aHGAtoDispensa {Property Let/Get}
     Private mAtoDispensa As String = ""
     Public Property CR_aHGAtoDispensa() As String
         Get
@@ -252,7 +234,6 @@ VB6Annotation(GlobalClass:=True)> Public Class CRHistoricoSalarial
         End Set
     End Property
 
-    'CR_aHGAtoIncorporacao {Property Let/Get}
     Private mAtoIncorporacao As String = ""
     Public Property CR_aHGAtoIncorporacao() As String
         Get
@@ -267,7 +248,6 @@ VB6Annotation(GlobalClass:=True)> Public Class CRHistoricoSalarial
         End Set
     End Property
 
-    'CR_aHGIncorporaFuncao {Property Let/Get}
     Private mIncorporaFuncao As Short
     Public Property CR_aHGIncorporaFuncao() As Short
         Get
@@ -282,7 +262,6 @@ VB6Annotation(GlobalClass:=True)> Public Class CRHistoricoSalarial
         End Set
     End Property
 
-    'CR_aHGDataIniFuncConf {Property Let/Get}
     Private mDataIniFuncConf As Object
     Public Property CR_aHGDataIniFuncConf() As Object
         Get
@@ -297,7 +276,6 @@ VB6Annotation(GlobalClass:=True)> Public Class CRHistoricoSalarial
         End Set
     End Property
 
-    'CR_aHGDataFimFuncConf {Property Let/Get}
     Private mDataFimFuncConf As Object
     Public Property CR_aHGDataFimFuncConf() As Object
         Get
@@ -312,7 +290,6 @@ VB6Annotation(GlobalClass:=True)> Public Class CRHistoricoSalarial
         End Set
     End Property
 
-    'CR_aHGDataIncorporacao {Property Let/Get}
     Private mDataIncorporacao As Object
     Public Property CR_aHGDataIncorporacao() As Object
         Get
@@ -327,7 +304,6 @@ VB6Annotation(GlobalClass:=True)> Public Class CRHistoricoSalarial
         End Set
     End Property
 
-    'CR_aCodEmpresaCargo {Property Let/Get}
     Private mCodEmpresaCargo As String = ""
     Public Property CR_aCodEmpresaCargo() As String
         Get
@@ -342,7 +318,6 @@ VB6Annotation(GlobalClass:=True)> Public Class CRHistoricoSalarial
         End Set
     End Property
 
-    'CR_aHSCodCargo {Property Let/Get}
     Private mCodCargo As String = ""
     Public Property CR_aHSCodCargo() As String
         Get
@@ -357,7 +332,6 @@ VB6Annotation(GlobalClass:=True)> Public Class CRHistoricoSalarial
         End Set
     End Property
 
-    'CR_aHSDenominacao {Property Let/Get}
     Public Property CR_aHSDenominacao() As String
         Get
 
@@ -371,7 +345,6 @@ VB6Annotation(GlobalClass:=True)> Public Class CRHistoricoSalarial
         End Set
     End Property
 
-    'CR_aHSValorSalario {Property Let/Get}
     Private mValorSalario As Double
     Public Property CR_aHSValorSalario() As Double
         Get
@@ -386,7 +359,6 @@ VB6Annotation(GlobalClass:=True)> Public Class CRHistoricoSalarial
         End Set
     End Property
 
-    'CR_aVariacaoPercentual {Property Let/Get}
     Public Property CR_aVariacaoPercentual() As Double
         Get
 
@@ -400,7 +372,6 @@ VB6Annotation(GlobalClass:=True)> Public Class CRHistoricoSalarial
         End Set
     End Property
 
-    'CR_aHSCodGrupo {Property Let/Get}
     Private mCodGrupo As String = ""
     Public Property CR_aHSCodGrupo() As String
         Get
@@ -415,7 +386,6 @@ VB6Annotation(GlobalClass:=True)> Public Class CRHistoricoSalarial
         End Set
     End Property
 
-    'CR_aHSCodClasse {Property Let/Get}
     Private mCodClasse As String = ""
     Public Property CR_aHSCodClasse() As String
         Get
@@ -430,7 +400,6 @@ VB6Annotation(GlobalClass:=True)> Public Class CRHistoricoSalarial
         End Set
     End Property
 
-    'CR_aHSCodTabela {Property Let/Get}
     Private mCodTabela As String = ""
     Public Property CR_aHSCodTabela() As String
         Get
@@ -445,7 +414,6 @@ VB6Annotation(GlobalClass:=True)> Public Class CRHistoricoSalarial
         End Set
     End Property
 
-    'CR_aHSDataVigencia {Property Let/Get}
     Private mDataVigencia As Object
     Public Property CR_aHSDataVigencia() As Object
         Get
@@ -460,7 +428,6 @@ VB6Annotation(GlobalClass:=True)> Public Class CRHistoricoSalarial
         End Set
     End Property
 
-    'CR_aHSNroNivel {Property Let/Get}
     Private mNroNivel As Short
     Public Property CR_aHSNroNivel() As Short
         Get
@@ -475,7 +442,6 @@ VB6Annotation(GlobalClass:=True)> Public Class CRHistoricoSalarial
         End Set
     End Property
 
-    'CR_aCodEmpresa {Property Let/Get}
     Private mCodEmpresa As String = ""
     Public Property CR_aCodEmpresa() As String
         Get
@@ -490,7 +456,6 @@ VB6Annotation(GlobalClass:=True)> Public Class CRHistoricoSalarial
         End Set
     End Property
 
-    'CR_aNroFilial {Property Let/Get}
     Private mNroFilial As Short
     Public Property CR_aNroFilial() As Short
         Get
@@ -505,7 +470,6 @@ VB6Annotation(GlobalClass:=True)> Public Class CRHistoricoSalarial
         End Set
     End Property
 
-    'CR_aNroMatricula {Property Let/Get}
     Private mNroMatricula As Integer
     Public Property CR_aNroMatricula() As Integer
         Get
@@ -520,7 +484,6 @@ VB6Annotation(GlobalClass:=True)> Public Class CRHistoricoSalarial
         End Set
     End Property
 
-    'CR_aNroRegistro {Property Let/Get}
     Private mNroRegistro As Integer
     Public Property CR_aNroRegistro() As Integer
         Get
@@ -535,7 +498,6 @@ VB6Annotation(GlobalClass:=True)> Public Class CRHistoricoSalarial
         End Set
     End Property
 
-    'CR_iBDConexao {Property}
     Public Property CR_iBDConexao() As Connection
         Get
 
@@ -551,7 +513,6 @@ VB6Annotation(GlobalClass:=True)> Public Class CRHistoricoSalarial
 
     'METODOS DO MODULO
     '*****************************************************************
-    'CR_MontaSetAsc {Sub}
     Public Sub CR_MontaSetAsc()
 
         On Error GoTo TrataErro
@@ -602,7 +563,6 @@ TrataErro:
 
     End Sub
 
-    'CR_oRetorno {Function}
     Public ReadOnly Property CR_oRetorno() As Short
         Get
 
@@ -611,7 +571,6 @@ TrataErro:
         End Get
     End Property
 
-    'CR_iBDClasse {Property}
     Public WriteOnly Property CR_iBDClasse() As Short
         Set(ByVal Value As Short)
 
@@ -620,7 +579,6 @@ TrataErro:
         End Set
     End Property
 
-    'CR_Inicializa {Function}
     Public Function CR_Inicializa() As Boolean
 
         On Error GoTo TrataErro
@@ -661,7 +619,6 @@ TrataErro:
 
     End Function
 
-    'CR_PedeDadosHistorico {Function}
     Public Function CR_PedeDadosHistorico() As crEnumHSTipoRetorno
 
         On Error GoTo TrataErro
@@ -705,7 +662,6 @@ TrataErro:
 
     End Function
 
-    'CR_MontaSet {Sub}
     Public Sub CR_MontaSet(ByVal pQual As crEnumHSSelectSet, ByVal pModo As crEnumHSModoSet)
         On Error GoTo TrataErro
 
@@ -782,7 +738,6 @@ TrataErro:
 
     End Sub
 
-    'CR_Salva {Sub}
     Public Sub CR_Salva(ByVal pQual As crEnumHSSelectSet, ByVal pModo As crEnumHSModoSalva)
         On Error GoTo TrataErro
 
@@ -1109,7 +1064,6 @@ TrataErro:
 
     End Sub
 
-    'CR_AtualizaCargoSalario {Function}
     Public Function CR_AtualizaCargoSalario() As Boolean
         On Error GoTo Trata_Erro
 
@@ -1303,13 +1257,7 @@ Trata_Erro:
 
     End Function
 
-    'CR_AtualizaGratificacao {Function}
     Public Function CR_AtualizaGratificacao(ByVal pModo As crEnumHSModoAlteracao) As Boolean
-        'VERIFICA SE FOI INICIALIZADO
-        'VERIFICA SE HA VALOR NO IUP
-        'VERIFICA SE HA VALOR NA DATA DE ALTERACAO
-        'VERIFICA SE HA VALOR NO MOTIVO
-        'ALTERACAO PARA SALVAR OS CAMPOS NOVOS
         On Error GoTo TrataErro
 
         Dim vSQL As String = ""
@@ -1550,7 +1498,6 @@ TrataErro:
 
     End Function
 
-    'CR_AlteraCodRubrica {Function}
     Public Function CR_AlteraCodRubrica() As Boolean
         On Error GoTo TrataErro
 
@@ -1589,11 +1536,7 @@ TrataErro:
 
     End Function
 
-    'CR_Exclui {Sub}
     Public Sub CR_Exclui(ByVal pQual As crEnumHSSelectSet)
-        'VERIFICA SE JA FOI INICIALIZADO
-        'MONTA O SQL DE BUSCA
-        'TRADUZ O SQL
         On Error GoTo TrataErro
 
         Dim vSQL As String = ""
@@ -1645,7 +1588,6 @@ TrataErro:
 
     End Sub
 
-    'CR_LeProximo {Sub}
     Public Sub CR_LeProximo(ByVal pQual As crEnumHSSelectSet)
         On Error Resume Next
 
@@ -1664,13 +1606,7 @@ TrataErro:
 
     End Sub
 
-    'CR_MontaSetEsp {Sub}
     Public Sub CR_MontaSetEsp()
-
-        'VERIFICA SE JA FOI INICIALIZADO
-        'MONTA O SQL DE BUSCA
-        'TRADUZ O SQL
-        'VERIFICA SE NAO ENCONTROU REGISTROS
         On Error GoTo TrataErro
 
         Dim vSQL As String = ""
@@ -1721,7 +1657,6 @@ TrataErro:
 
     End Sub
 
-    'sMoveDados {Sub}
     Private Sub sMoveDados(ByVal pQual As crEnumHSSelectSet)
         On Error GoTo TrataErro
 
