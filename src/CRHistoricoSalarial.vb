@@ -534,18 +534,14 @@ VB6Annotation(GlobalClass:=True)> Public Class CRHistoricoSalarial
         vSQL = vSQL & " WHERE CodPessoa = %" & mCodPessoa
         vSQL = vSQL & " ORDER BY DataAlteracao ASC"
 
-        Dim oTraducao As CRSql80.CRSql = oSql
-
         'TRADUZ O SQL
-        If (oTraducao.CR_Traduz(vSQL, False)) Then
-            mDset = gCnx.Execute(oTraducao.CR_SQLGerado, , 0)
+        If (oSql.CR_Traduz(vSQL, False)) Then
+            mDset = gCnx.Execute(oSql.CR_SQLGerado, , 0)
         Else
-            oErro.CR_ExibeErros(1019, oTraducao.CR_MsgErro & vbCrLf & oTraducao.CR_SQLGerado, vbOKOnly + vbCritical, "Método: MontaSetAsc", 0)
+            oErro.CR_ExibeErros(1019, oSql.CR_MsgErro & vbCrLf & oSql.CR_SQLGerado, vbOKOnly + vbCritical, "Método: MontaSetAsc", 0)
             mRetorno = 2
             Exit Sub
         End If
-
-        oTraducao = Nothing
 
         'VERIFICA SE NAO ENCONTROU REGISTROS
         If mDset.EOF = True Then
@@ -583,8 +579,6 @@ TrataErro:
 
         On Error GoTo TrataErro
 
-        Dim oTraducao As CRSql80.CRSql
-
         'ASSUME QUE NAO FOI INICIALIZADO
         mInicializado = False
         'INICIALIZANDO A CLASSE BASE
@@ -602,9 +596,8 @@ TrataErro:
         oDll = New CRLib80.CRBiblioteca
         oSql = New CRSql80.CRSql
         oErro = New CRErro80.CRGerenciadorDeErros
-        oTraducao = oSql
-        oTraducao.CR_DBClasse = mClasseBD
-        oTraducao.CR_DBEsquema = ""
+        oSql.CR_DBClasse = mClasseBD
+        oSql.CR_DBEsquema = ""
 
         mInicializado = True
 FimInicia:
@@ -709,18 +702,14 @@ TrataErro:
 
         End If
 
-        Dim oTraducao As CRSql80.CRSql = oSql
-
         'TRADUZ O SQL
-        If (oTraducao.CR_Traduz(vSQL, False)) Then
-            mDset = gCnx.Execute(oTraducao.CR_SQLGerado, , 0)
+        If (oSql.CR_Traduz(vSQL, False)) Then
+            mDset = gCnx.Execute(oSql.CR_SQLGerado, , 0)
         Else
-            oErro.CR_ExibeErros(1019, oTraducao.CR_MsgErro & vbCrLf & oTraducao.CR_SQLGerado, vbOKOnly + vbCritical, "Método: MontaSet", 0)
+            oErro.CR_ExibeErros(1019, oSql.CR_MsgErro & vbCrLf & oSql.CR_SQLGerado, vbOKOnly + vbCritical, "Método: MontaSet", 0)
             mRetorno = 2
             Exit Sub
         End If
-
-        oTraducao = Nothing
 
         'VERIFICA SE NAO ENCONTROU REGISTROS
         If mDset.EOF = True Then
@@ -769,18 +758,14 @@ TrataErro:
             vSQL = vSQL & "] AND CodGratificacao=$[" & mCodGratificacao & "]"
         End If
 
-        Dim oTraducao As CRSql80.CRSql = oSql
-
         'TRADUZ O SQL
-        If (oTraducao.CR_Traduz(vSQL, False)) Then
-            vrs = gCnx.Execute(oTraducao.CR_SQLGerado, , 0)
+        If (oSql.CR_Traduz(vSQL, False)) Then
+            vrs = gCnx.Execute(oSql.CR_SQLGerado, , 0)
         Else
-            oErro.CR_ExibeErros(1019, oTraducao.CR_MsgErro & vbCrLf & oTraducao.CR_SQLGerado, vbOKOnly + vbCritical, "Método: Salva", 0)
+            oErro.CR_ExibeErros(1019, oSql.CR_MsgErro & vbCrLf & oSql.CR_SQLGerado, vbOKOnly + vbCritical, "Método: Salva", 0)
             mRetorno = 2
             GoTo TerminaProc
         End If
-
-        oTraducao = Nothing
 
         'VERIFICA SE NAO ENCONTROU REGISTROS
         If vrs.EOF = True Then
@@ -884,18 +869,15 @@ MontaSalario:
             vSQL = vSQL & " AND CodMotivo =$[" & mCodMotivo & "]"
         End If
 
-        oTraducao = oSql
-
         'TRADUZ O SQL
-        If (oTraducao.CR_Traduz(vSQL, False)) Then
-            gCnx.Execute(oTraducao.CR_SQLGerado)
+        If (oSql.CR_Traduz(vSQL, False)) Then
+            gCnx.Execute(oSql.CR_SQLGerado)
         Else
-            oErro.CR_ExibeErros(1019, oTraducao.CR_MsgErro & vbCrLf & oTraducao.CR_SQLGerado, vbOKOnly + vbCritical, "Método: Salva", 0)
+            oErro.CR_ExibeErros(1019, oSql.CR_MsgErro & vbCrLf & oSql.CR_SQLGerado, vbOKOnly + vbCritical, "Método: Salva", 0)
             mRetorno = 2
             GoTo TerminaProc
         End If
 
-        oTraducao = Nothing
         mRetorno = 0
 
         GoTo TerminaProc
@@ -1027,18 +1009,14 @@ MontaGratificacao:
             vSQL = vSQL & "] AND CodGratificacao=$[" & mCodGratificacao & "]"
         End If
 
-        Dim oTraducaoG As CRSql80.CRSql = oSql
-
         'TRADUZ O SQL
-        If (oTraducaoG.CR_Traduz(vSQL, False)) Then
-            gCnx.Execute(oTraducaoG.CR_SQLGerado)
+        If (oSql.CR_Traduz(vSQL, False)) Then
+            gCnx.Execute(oSql.CR_SQLGerado)
         Else
-            oErro.CR_ExibeErros(1019, oTraducaoG.CR_MsgErro & vbCrLf & oTraducaoG.CR_SQLGerado, vbOKOnly + vbCritical, "Método: Salva", 0)
+            oErro.CR_ExibeErros(1019, oSql.CR_MsgErro & vbCrLf & oSql.CR_SQLGerado, vbOKOnly + vbCritical, "Método: Salva", 0)
             mRetorno = 2
             GoTo TerminaProc
         End If
-
-        oTraducaoG = Nothing
 
         mRetorno = 0
 
@@ -1099,18 +1077,14 @@ TrataErro:
             vSQL = vSQL & " AND DataAlteracao = @" & mDataAlteracao
             vSQL = vSQL & " AND CodMotivo =$[" & mCodMotivo & "]"
 
-            Dim oTraducao As CRSql80.CRSql = oSql
-
             'TRADUZ O SQL
-            If (oTraducao.CR_Traduz(vSQL, False)) Then
-                gCnx.Execute(oTraducao.CR_SQLGerado)
+            If (oSql.CR_Traduz(vSQL, False)) Then
+                gCnx.Execute(oSql.CR_SQLGerado)
             Else
-                oErro.CR_ExibeErros(1019, oTraducao.CR_MsgErro & vbCrLf & oTraducao.CR_SQLGerado, vbOKOnly + vbCritical, "Método: AtualizaCargoSalario", 0)
+                oErro.CR_ExibeErros(1019, oSql.CR_MsgErro & vbCrLf & oSql.CR_SQLGerado, vbOKOnly + vbCritical, "Método: AtualizaCargoSalario", 0)
                 If mClasseBD <> 2 Then gCnx.RollbackTrans()
                 Exit Function
             End If
-
-            oTraducao = Nothing
 
         End If
 
@@ -1121,18 +1095,14 @@ TrataErro:
             vSQL = vSQL & " WHERE CodPessoa = %" & mCodPessoa
             vSQL = vSQL & " ORDER BY DataAlteracao DESC"
 
-            Dim oTraducao As CRSql80.CRSql = oSql
-
             'TRADUZ O SQL
-            If (oTraducao.CR_Traduz(vSQL, False)) Then
-                vrs = gCnx.Execute(oTraducao.CR_SQLGerado, , 0)
+            If (oSql.CR_Traduz(vSQL, False)) Then
+                vrs = gCnx.Execute(oSql.CR_SQLGerado, , 0)
             Else
-                oErro.CR_ExibeErros(1019, oTraducao.CR_MsgErro & vbCrLf & oTraducao.CR_SQLGerado, vbOKOnly + vbCritical, "Método: AtualizaCargoSalario", 0)
+                oErro.CR_ExibeErros(1019, oSql.CR_MsgErro & vbCrLf & oSql.CR_SQLGerado, vbOKOnly + vbCritical, "Método: AtualizaCargoSalario", 0)
                 If mClasseBD <> 2 Then gCnx.RollbackTrans()
                 Exit Function
             End If
-
-            oTraducao = Nothing
 
             'VERIFICA SE ENCONTROU REGISTROS COM SALARIO
             If vrs.EOF <> True AndAlso Not VB6VariantMethods.IsNull6(vrs.Fields("ValorSalario").Value) _
@@ -1150,18 +1120,14 @@ TrataErro:
         vSQL = vSQL & "],pffValorSalario=#" & mValorSalario
         vSQL = vSQL & " WHERE pffCodPessoa=%" & mCodPessoa
 
-        Dim oTraducaoUppdPessFuncFisica As CRSql80.CRSql = oSql
-
         'TRADUZ O SQL
-        If (oTraducaoUppdPessFuncFisica.CR_Traduz(vSQL, False)) Then
-            gCnx.Execute(oTraducaoUppdPessFuncFisica.CR_SQLGerado)
+        If (oSql.CR_Traduz(vSQL, False)) Then
+            gCnx.Execute(oSql.CR_SQLGerado)
         Else
-            oErro.CR_ExibeErros(1019, oTraducaoUppdPessFuncFisica.CR_MsgErro & vbCrLf & oTraducaoUppdPessFuncFisica.CR_SQLGerado, vbOKOnly + vbCritical, "Método: AtualizaCargoSalario", 0)
+            oErro.CR_ExibeErros(1019, oSql.CR_MsgErro & vbCrLf & oSql.CR_SQLGerado, vbOKOnly + vbCritical, "Método: AtualizaCargoSalario", 0)
             If mClasseBD <> 2 Then gCnx.RollbackTrans()
             Exit Function
         End If
-
-        oTraducaoUppdPessFuncFisica = Nothing
 
         ' SO GRAVA OS DADOS NA TAB DE HISTORICO E PARA AS EMPRESAS EM QUESTAO SE A ROTINA QUE O CHAMOU
         ' NAO DEU RETORNO INDICANDO QUE A SUA EXECUCAO DEVE SER INTERROMPIDA SEM EFEITOS SUPLEMENTARES.
@@ -1214,18 +1180,14 @@ TrataErro:
                 vSQL = vSQL & ",%" & mNroRegistro
                 vSQL = vSQL & ",%" & mNroMatricula & ")"
 
-                Dim oTraducaoInPessHistSal As CRSql80.CRSql = oSql
-
                 'TRADUZ O SQL
-                If (oTraducaoInPessHistSal.CR_Traduz(vSQL, False)) Then
-                    gCnx.Execute(oTraducaoInPessHistSal.CR_SQLGerado)
+                If (oSql.CR_Traduz(vSQL, False)) Then
+                    gCnx.Execute(oSql.CR_SQLGerado)
                 Else
-                    oErro.CR_ExibeErros(1019, oTraducaoInPessHistSal.CR_MsgErro & vbCrLf & oTraducaoInPessHistSal.CR_SQLGerado, vbOKOnly + vbCritical, "Método: AtualizaCargoSalario", 0)
+                    oErro.CR_ExibeErros(1019, oSql.CR_MsgErro & vbCrLf & oSql.CR_SQLGerado, vbOKOnly + vbCritical, "Método: AtualizaCargoSalario", 0)
                     If mClasseBD <> 2 Then gCnx.RollbackTrans()
                     Exit Function
                 End If
-
-                oTraducaoInPessHistSal = Nothing
 
             End If
 
@@ -1301,18 +1263,14 @@ Trata_Erro:
         vSQL = vSQL & " AND DataAlteracao = @" & mDataAlteracao
         vSQL = vSQL & " AND CodMotivo =$[" & mCodMotivo & "]"
 
-        Dim oTraducao As CRSql80.CRSql = oSql
-
         'TRADUZ O SQL
-        If (oTraducao.CR_Traduz(vSQL, False)) Then
-            gCnx.Execute(oTraducao.CR_SQLGerado)
+        If (oSql.CR_Traduz(vSQL, False)) Then
+            gCnx.Execute(oSql.CR_SQLGerado)
         Else
-            oErro.CR_ExibeErros(1019, oTraducao.CR_MsgErro & vbCrLf & oTraducao.CR_SQLGerado, vbOKOnly + vbCritical, "Método: AtualizaGratificacao", 0)
+            oErro.CR_ExibeErros(1019, oSql.CR_MsgErro & vbCrLf & oSql.CR_SQLGerado, vbOKOnly + vbCritical, "Método: AtualizaGratificacao", 0)
             If mClasseBD <> 2 Then gCnx.RollbackTrans()
             Exit Function
         End If
-
-        oTraducao = Nothing
 
         If pModo = crEnumHSModoAlteracao.crIncluirGratificacao Then
             vSQL = "INSERT INTO GRATIF_PESSOA"
@@ -1370,18 +1328,14 @@ Trata_Erro:
 
         End If
 
-        Dim oTraducaoDelPessHistGrat As CRSql80.CRSql = oSql
-
         'TRADUZ O SQL
-        If (oTraducaoDelPessHistGrat.CR_Traduz(vSQL, False)) Then
-            gCnx.Execute(oTraducaoDelPessHistGrat.CR_SQLGerado)
+        If (oSql.CR_Traduz(vSQL, False)) Then
+            gCnx.Execute(oSql.CR_SQLGerado)
         Else
-            oErro.CR_ExibeErros(1019, oTraducaoDelPessHistGrat.CR_MsgErro & vbCrLf & oTraducaoDelPessHistGrat.CR_SQLGerado, vbOKOnly + vbCritical, "Método: AtualizaGratificacao", 0)
+            oErro.CR_ExibeErros(1019, oSql.CR_MsgErro & vbCrLf & oSql.CR_SQLGerado, vbOKOnly + vbCritical, "Método: AtualizaGratificacao", 0)
             If mClasseBD <> 2 Then gCnx.RollbackTrans()
             Exit Function
         End If
-
-        oTraducaoDelPessHistGrat = Nothing
 
         ' SO GRAVA OS DADOS NA TAB DE HISTORICO E PARA AS EMPRESAS EM QUESTAO SE A ROTINA QUE O CHAMOU
         ' NAO DEU RETORNO INDICANDO QUE A SUA EXECUCAO DEVE SER INTERROMPIDA SEM EFEITOS SUPLEMENTARES.
@@ -1459,18 +1413,14 @@ Trata_Erro:
             End If
             vSQL = vSQL & ")"
 
-            oTraducao = oSql
-
             'TRADUZ O SQL
-            If (oTraducao.CR_Traduz(vSQL, False)) Then
-                gCnx.Execute(oTraducao.CR_SQLGerado)
+            If (oSql.CR_Traduz(vSQL, False)) Then
+                gCnx.Execute(oSql.CR_SQLGerado)
             Else
-                oErro.CR_ExibeErros(1019, oTraducao.CR_MsgErro & vbCrLf & oTraducao.CR_SQLGerado, vbOKOnly + vbCritical, "Método: AtualizaGratificacao", 0)
+                oErro.CR_ExibeErros(1019, oSql.CR_MsgErro & vbCrLf & oSql.CR_SQLGerado, vbOKOnly + vbCritical, "Método: AtualizaGratificacao", 0)
                 If mClasseBD <> 2 Then gCnx.RollbackTrans()
                 Exit Function
             End If
-
-            oTraducao = Nothing
 
         End If
 
@@ -1511,17 +1461,13 @@ TrataErro:
         vSQL = vSQL & "] AND gpsDataVigencia=@" & mDataVigenciaGrat
         vSQL = vSQL & " AND gpsCodGratificacao=$[" & mCodGratificacao & "]"
 
-        Dim oTraducao As CRSql80.CRSql = oSql
-
         'TRADUZ O SQL
-        If (oTraducao.CR_Traduz(vSQL, False)) Then
-            gCnx.Execute(oTraducao.CR_SQLGerado)
+        If (oSql.CR_Traduz(vSQL, False)) Then
+            gCnx.Execute(oSql.CR_SQLGerado)
         Else
-            oErro.CR_ExibeErros(1019, oTraducao.CR_MsgErro & vbCrLf & oTraducao.CR_SQLGerado, vbOKOnly + vbCritical, "Método: AlteraCodRubrica", 0)
+            oErro.CR_ExibeErros(1019, oSql.CR_MsgErro & vbCrLf & oSql.CR_SQLGerado, vbOKOnly + vbCritical, "Método: AlteraCodRubrica", 0)
             Exit Function
         End If
-
-        oTraducao = Nothing
 
         CR_AlteraCodRubrica = True
 TrataFim:
@@ -1565,18 +1511,14 @@ TrataErro:
             vSQL = vSQL & "] AND CodGratificacao=$[" & mCodGratificacao & "]"
         End If
 
-        Dim oTraducao As CRSql80.CRSql = oSql
-
         'TRADUZ O SQL
-        If (oTraducao.CR_Traduz(vSQL, False)) Then
-            gCnx.Execute(oTraducao.CR_SQLGerado)
+        If (oSql.CR_Traduz(vSQL, False)) Then
+            gCnx.Execute(oSql.CR_SQLGerado)
         Else
-            oErro.CR_ExibeErros(1019, oTraducao.CR_MsgErro & vbCrLf & oTraducao.CR_SQLGerado, vbOKOnly + vbCritical, "Método: Exclui", 0)
+            oErro.CR_ExibeErros(1019, oSql.CR_MsgErro & vbCrLf & oSql.CR_SQLGerado, vbOKOnly + vbCritical, "Método: Exclui", 0)
             mRetorno = 2
             Exit Sub
         End If
-
-        oTraducao = Nothing
 
         mRetorno = 0
 
@@ -1628,18 +1570,14 @@ TrataErro:
         vSQL = vSQL & " AND DataAlteracao <=@" & mDataFinal
         vSQL = vSQL & " ORDER BY DataAlteracao ASC, CodCargo ASC"
 
-        Dim oTraducao As CRSql80.CRSql = oSql
-
         'TRADUZ O SQL
-        If (oTraducao.CR_Traduz(vSQL, False)) Then
-            mDset = gCnx.Execute(oTraducao.CR_SQLGerado, , 0)
+        If (oSql.CR_Traduz(vSQL, False)) Then
+            mDset = gCnx.Execute(oSql.CR_SQLGerado, , 0)
         Else
-            oErro.CR_ExibeErros(1019, oTraducao.CR_MsgErro & vbCrLf & oTraducao.CR_SQLGerado, vbOKOnly + vbCritical, "Método: MontaSetEsp", 0)
+            oErro.CR_ExibeErros(1019, oSql.CR_MsgErro & vbCrLf & oSql.CR_SQLGerado, vbOKOnly + vbCritical, "Método: MontaSetEsp", 0)
             mRetorno = 2
             Exit Sub
         End If
-
-        oTraducao = Nothing
 
         'VERIFICA SE NAO ENCONTROU REGISTROS
         If mDset.EOF = True Then
