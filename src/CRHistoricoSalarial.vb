@@ -53,7 +53,7 @@ VB6Annotation(GlobalClass:=True)> Public Class CRHistoricoSalarial
         Set(ByVal Value As crEnumHSModoHistorico)
 
             mModoHistorico = Value
-            H_DADOS.ModoHistorico = CShort(mModoHistorico)
+            H_DADOS.ModoHistorico = mModoHistorico
 
         End Set
     End Property
@@ -631,7 +631,7 @@ TrataErro:
 
         VB6Methods.DoEvents6()
 
-        If H_DADOS.Retorno = 0 Then
+        If H_DADOS.Retorno = crEnumHSTipoRetorno.cr0Continua Then
 
             ' PEGA OS DADOS DA TELA
             mDataAlteracao = H_DADOS.DataHistorico
@@ -1131,7 +1131,7 @@ TrataErro:
 
         ' SO GRAVA OS DADOS NA TAB DE HISTORICO E PARA AS EMPRESAS EM QUESTAO SE A ROTINA QUE O CHAMOU
         ' NAO DEU RETORNO INDICANDO QUE A SUA EXECUCAO DEVE SER INTERROMPIDA SEM EFEITOS SUPLEMENTARES.
-        If H_DADOS.Retorno <> 2 Then
+        If H_DADOS.Retorno <> crEnumHSTipoRetorno.cr2Dispensa Then
 
             'ALTERACAO PARA SALVAR OS CAMPOS NOVOS
             If IsDate(mDataAlteracao) And mCodMotivo <> "" Then
@@ -1339,7 +1339,7 @@ Trata_Erro:
 
         ' SO GRAVA OS DADOS NA TAB DE HISTORICO E PARA AS EMPRESAS EM QUESTAO SE A ROTINA QUE O CHAMOU
         ' NAO DEU RETORNO INDICANDO QUE A SUA EXECUCAO DEVE SER INTERROMPIDA SEM EFEITOS SUPLEMENTARES.
-        If H_DADOS.Retorno <> 2 Then
+        If H_DADOS.Retorno <> crEnumHSTipoRetorno.cr2Dispensa Then
 
             vSQL = "INSERT INTO RGL_HISTORICO_GRATIFICACAO("
             vSQL = vSQL & "CodPessoa,"

@@ -45,7 +45,7 @@ Friend Class fDadosHistorico
     End Sub
 
     Private Sub cmdCancela_Click() Handles cmdCancela.Click
-        H_DADOS.Retorno = 1
+        H_DADOS.Retorno = crEnumHSTipoRetorno.cr1Cancela
         Unload6(Me)
     End Sub
 
@@ -54,7 +54,7 @@ Friend Class fDadosHistorico
         On Error GoTo Trata_Erro
 
         ' Set to cancel first, so any failed check that exits early reports cancel.
-        H_DADOS.Retorno = 1
+        H_DADOS.Retorno = crEnumHSTipoRetorno.cr1Cancela
 
         If Len6(sCodMotivo) = 0 Then
             Call oErro.CR_ExibeErros(184, "", vbCritical + vbOKOnly, "Crítica", 1)
@@ -69,7 +69,7 @@ Friend Class fDadosHistorico
                 txDataAlt.SetFocus()
                 Exit Sub
             End If
-            If (H_DADOS.ModoHistorico = 0) And IsDate6(H_DADOS.DataLimite) Then
+            If (H_DADOS.ModoHistorico = crEnumHSModoHistorico.cr0AlteracaoIndividual) And IsDate6(H_DADOS.DataLimite) Then
                 ' Only dates before DataLimite are rejected; the same day gives 0 and is accepted,
                 ' one day before gives -1.
                 If DateDiff6("d", H_DADOS.DataLimite, txDataAlt.FormattedText, FirstDayOfWeek.Sunday, FirstWeekOfYear.Jan1) < 0 Then
@@ -84,7 +84,7 @@ Friend Class fDadosHistorico
             End If
         End If
         ' Only reached once every check passes.
-        H_DADOS.Retorno = 0
+        H_DADOS.Retorno = crEnumHSTipoRetorno.cr0Continua
         Unload6(Me)
 Sair:
         Exit Sub
@@ -98,7 +98,7 @@ Trata_Erro:
 
     Private Sub cmdDispensa_Click() Handles cmdDispensa.Click
         ' 2 means the user skipped the entry.
-        H_DADOS.Retorno = 2
+        H_DADOS.Retorno = crEnumHSTipoRetorno.cr2Dispensa
         Unload6(Me)
     End Sub
 
@@ -109,7 +109,7 @@ Trata_Erro:
         Me.Top = ((VisualBasic6_Support.Screen6.Height - Me.Height) / 2)
         Me.Left = ((VisualBasic6_Support.Screen6.Width - Me.Width) / 2)
 
-        If H_DADOS.ModoHistorico = 0 Then
+        If H_DADOS.ModoHistorico = crEnumHSModoHistorico.cr0AlteracaoIndividual Then
             txDataAlt.Enabled = True
             ' Defaults to the first day of the current month; in March this gives "01/03/" plus
             ' the year.
@@ -133,7 +133,7 @@ Trata_Erro:
         ' 1 is an unload from code, as the buttons do after setting Retorno; any other close
         ' counts as cancel.
         If UnloadMode <> 1 Then
-            H_DADOS.Retorno = 1
+            H_DADOS.Retorno = crEnumHSTipoRetorno.cr1Cancela
         End If
     End Sub
 
